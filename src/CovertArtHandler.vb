@@ -336,7 +336,7 @@ Public Class CovertArtHandler
     End Function
     'Handles amazon covers retrieving
     Private Function HandleAmazon(ByVal ArtistName As String, ByVal AlbumName As String) As List(Of CoverInfo)
-        Dim CurrProvider As New SearchProvider("Amazon Web Service", QueryMethod.GET, "http://webservices.amazon.com/onca/xml?AWSAccessKeyId=%id%&Artist=%artist%&Operation=ItemSearch&ResponseGroup=Images&SearchIndex=Music&Service=AWSECommerceService&Timestamp=%time%&Title=%album%", "YOUR_AWS_ACCESS_KEY_ID", New XMLNamespaceInfo("aws", "http://webservices.amazon.com/AWSECommerceService/2005-10-05"), "/aws:ItemSearchResponse/aws:Items/aws:Item/aws:LargeImage", New ImagePropertiesSet("Width", "Height", Nothing, "URL"))
+        Dim CurrProvider As New SearchProvider("Amazon Web Service", QueryMethod.REST, "http://webservices.amazon.com/onca/xml?AWSAccessKeyId=%id%&Artist=%artist%&Operation=ItemSearch&ResponseGroup=Images&SearchIndex=Music&Service=AWSECommerceService&Timestamp=%time%&Title=%album%", "YOUR_AWS_ACCESS_KEY_ID", New XMLNamespaceInfo("aws", "http://webservices.amazon.com/AWSECommerceService/2005-10-05"), "/aws:ItemSearchResponse/aws:Items/aws:Item/aws:LargeImage", New ImagePropertiesSet("Width", "Height", Nothing, "URL"))
         Dim AmazonString As String
         Dim HMAC_Msg() As Byte
         Dim HMAC_Key() As Byte
@@ -379,7 +379,7 @@ Public Class CovertArtHandler
     End Function
     'Handles Yahoo coder retrieving
     Private Function HandleYahoo(ByVal ArtistName As String, ByVal AlbumName As String) As List(Of CoverInfo)
-        Dim CurrProvider As New SearchProvider("Yahoo", QueryMethod.GET, "http://search.yahooapis.com/ImageSearchService/V1/imageSearch?appid=%id%&query=""%artist%""+%album%+cover&results=5", "YOUR_YAHOO_APP_ID", New XMLNamespaceInfo("yahoo", "urn:yahoo:srchmi"), "/yahoo:ResultSet/yahoo:Result", New ImagePropertiesSet("Width", "Height", "Title", "Url"))
+        Dim CurrProvider As New SearchProvider("Yahoo", QueryMethod.REST, "http://search.yahooapis.com/ImageSearchService/V1/imageSearch?appid=%id%&query=""%artist%""+%album%+cover&results=5", "YOUR_YAHOO_APP_ID", New XMLNamespaceInfo("yahoo", "urn:yahoo:srchmi"), "/yahoo:ResultSet/yahoo:Result", New ImagePropertiesSet("Width", "Height", "Title", "Url"))
 
         ' The last Replace turns every space into "+", both in the names and in the template. The
         ' names are not otherwise URL-encoded. The quotes keep the artist name together as a
