@@ -137,7 +137,7 @@ Public Class CovertArtHandler
             ' The path is taken from AAD_Output.SelectedIndex, and the path entry is removed
             ' before the list line. Removing the list line changes SelectedIndex, so this order
             ' keeps both lists aligned.
-            PreviewImg.Save(MissingCoversDirPathes(AAD_Output.SelectedIndex).ToString & "\" & AAD_Covername.Text, Imaging.ImageFormat.Jpeg)
+            PreviewImg.Save(MissingCoversDirPathes(AAD_Output.SelectedIndex).ToString & IO.Path.DirectorySeparatorChar & AAD_Covername.Text, Imaging.ImageFormat.Jpeg)
 
             'remove dirpath from cover search
             MissingCoversDirPathes.RemoveAt(AAD_Output.SelectedIndex)
@@ -187,7 +187,7 @@ Public Class CovertArtHandler
         If Not IsNothing(Directory.GetParent(Path)) Then
             If Contains_Music(Path) Then
                 If Locate_AA(Path) = Nothing Then
-                    Tmp = Path.Split("\"c)
+                    Tmp = Path.Split(IO.Path.DirectorySeparatorChar)
                     Index += 1
                     MissingCoversDirPathes.Add(Path)
                     ' Because the path is not a root, it has at least two segments. Example:

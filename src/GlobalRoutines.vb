@@ -100,14 +100,14 @@ Function Locate_AA(ByVal Path As String) As String
     ' Fixed names win over patterns and are tried in array order, so cover.jpg beats
     ' folder.jpg.
     For Each CoverFile As String In CoverFiles
-        If IO.File.Exists(Path + "\" + CoverFile) Then Return Path + "\" + CoverFile
+        If IO.File.Exists(Path + IO.Path.DirectorySeparatorChar + CoverFile) Then Return Path + IO.Path.DirectorySeparatorChar + CoverFile
     Next
 
     ' GetFiles throws if Path is missing. The patterns are unanchored, so ".*_Large" matches
     ' any name containing "_Large".
     For Each File As String In IO.Directory.GetFiles(Path)
         For Each Exp As String In CoverFilesExps
-            If Regex.IsMatch(File.Substring(File.LastIndexOf("\"c) + 1), Exp) Then Return File
+            If Regex.IsMatch(File.Substring(File.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1), Exp) Then Return File
         Next
     Next
 
