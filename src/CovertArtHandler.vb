@@ -122,6 +122,7 @@ Public Class CovertArtHandler
         ' becomes "album ", so the trim has to come after them.
         MusicInfo.Artist = MusicInfo.Artist.Trim(" "c)
         MusicInfo.Album = MusicInfo.Album.Trim(" "c)
+        If AAD_Opt_RemoveArtistName.Checked Then MusicInfo.Artist = ""
 
         LoadImagesList(MusicInfo.Artist, MusicInfo.Album)
     End Sub
@@ -496,14 +497,17 @@ Public Class CovertArtHandler
             Try
                 WebC = New Net.WebClient
 
+                ' A failed download adds no item, so the cover and its thumbnail take the list position
+                ' that the preview and the save read.
+                Dim Pos As Integer = AAD_Preview.Items.Count
                 ' The MemoryStream is left open, because Image.FromStream needs its stream for as
                 ' long as the bitmap is in use.
-                FullSizeCovers(idx) = Image.FromStream(New System.IO.MemoryStream(WebC.DownloadData(CoversInfo(idx).Url)))
+                FullSizeCovers(Pos) = Image.FromStream(New System.IO.MemoryStream(WebC.DownloadData(CoversInfo(idx).Url)))
 
-                ImgThumb = ResizeAndReturn(FullSizeCovers(idx), CoversList.ImageSize.Width, CoversList.ImageSize.Height, True)
+                ImgThumb = ResizeAndReturn(FullSizeCovers(Pos), CoversList.ImageSize.Width, CoversList.ImageSize.Height, True)
 
                 CoversList.Images.Add(ImgThumb)
-                AAD_Preview.Items.Add(CoversInfo(idx).Title & vbCr & CoversInfo(idx).Size, idx).SubItems.Add(CoversInfo(idx).Url)
+                AAD_Preview.Items.Add(CoversInfo(idx).Title & vbCr & CoversInfo(idx).Size, Pos).SubItems.Add(CoversInfo(idx).Url)
             Catch ex As Exception
                 MsgBox("An error occured while downloading cover art file: " & vbCr & ex.Message, MsgBoxStyle.Critical, "Error")
             End Try
