@@ -5,7 +5,6 @@ Module Program
         Dim Handler As New CoverArtLib.CovertArtHandler
         Handler.Dock = DockStyle.Fill
         Host.ClientSize = Handler.Size
-        Host.Text = "CoverArtLib example"
         Host.Controls.Add(Handler)
         AddHandler Host.Load, Sub() Handler.LoadConfig()
         AddHandler Host.FormClosing, Sub() Handler.SaveConfig()

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class ScanTests
     ' Writes empty files under Root, each given by its path below it.
     Shared Sub MakeFiles(ByVal Root As String, ByVal ParamArray Files() As String)

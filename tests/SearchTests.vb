@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class SearchTests
     Const SecretKey As String = "YOUR_AWS_SECRET_KEY"
     ReadOnly Library As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
