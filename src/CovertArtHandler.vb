@@ -199,8 +199,11 @@ Public Class CovertArtHandler
         End If
         'for each subdir
         For Each CurrDir In Directory.GetDirectories(Path)
-            'recurse
-            SearchForMissingFolderArt(CurrDir)
+            'recurse; a folder the user may not read is passed over
+            Try
+                SearchForMissingFolderArt(CurrDir)
+            Catch ex As UnauthorizedAccessException
+            End Try
         Next
     End Sub
     'Function borrowed from google function search
@@ -382,10 +385,10 @@ Public Class CovertArtHandler
     Private Function HandleYahoo(ByVal ArtistName As String, ByVal AlbumName As String) As List(Of CoverInfo)
         Dim CurrProvider As New SearchProvider("Yahoo", QueryMethod.REST, "http://search.yahooapis.com/ImageSearchService/V1/imageSearch?appid=%id%&query=""%artist%""+%album%+cover&results=5", "YOUR_YAHOO_APP_ID", New XMLNamespaceInfo("yahoo", "urn:yahoo:srchmi"), "/yahoo:ResultSet/yahoo:Result", New ImagePropertiesSet("Width", "Height", "Title", "Url"))
 
-        ' The last Replace turns every space into "+", both in the names and in the template. The
-        ' names are not otherwise URL-encoded. The quotes keep the artist name together as a
+        ' The names are URL-encoded, as for Amazon, so their spaces are already "%20" when the last
+        ' Replace turns any space left into "+". The quotes keep the artist name together as a
         ' phrase.
-        CurrProvider.Address = CurrProvider.Address.Replace("%id%", CurrProvider.AppId).Replace("%artist%", ArtistName).Replace("%album%", AlbumName).Replace(" ", "+")
+        CurrProvider.Address = CurrProvider.Address.Replace("%id%", CurrProvider.AppId).Replace("%artist%", URLEncode(ArtistName)).Replace("%album%", URLEncode(AlbumName)).Replace(" ", "+")
 
         Dim XMLDoc As New XmlDocument
         XMLDoc.XmlResolver = Nothing
@@ -523,15 +526,15 @@ Public Class CovertArtHandler
         Dim grphTemp As System.Drawing.Graphics
         Dim ClipArea As RectangleF
 
-        ' Images smaller than the box in both dimensions are never enlarged. In that case the same
-        ' instance is returned, not a copy, and it is not framed even when Frame is True.
-        If ((w > Img.Width) And (h > Img.Height)) Then
+        ' Images smaller than the box in both dimensions are never enlarged. Without Frame the same
+        ' instance is returned, not a copy; with Frame it is centred at its own size.
+        If ((w > Img.Width) And (h > Img.Height)) And Not Frame Then
             Return Img
         End If
 
-        ' The smaller ratio keeps the aspect ratio inside a w×h box. Example: a 1000×800 image in
-        ' a 500×500 box gives a ratio of 0.5, so the result is 500×400.
-        ResizeRatio = Math.Min((w / Img.Width), (h / Img.Height))
+        ' The smaller ratio keeps the aspect ratio inside a w×h box, and is at most 1. Example: a
+        ' 1000×800 image in a 500×500 box gives a ratio of 0.5, so the result is 500×400.
+        ResizeRatio = Math.Min(1, Math.Min((w / Img.Width), (h / Img.Height)))
 
         ' VB rounds a Single to the nearest Integer here rather than truncating, so a side can
         ' come out one pixel off the exact product.
@@ -547,6 +550,7 @@ Public Class CovertArtHandler
         ClipArea = New RectangleF((resized.Width - NewWidth) / 2, (resized.Height - NewHeight) / 2, NewWidth, NewHeight)
         grphTemp = Graphics.FromImage(resized)
         grphTemp.DrawImage(Img, ClipArea)
+        grphTemp.Dispose()
         Return resized
     End Function
     'borrowed from strings functions
@@ -601,8 +605,9 @@ Public Class CovertArtHandler
     'Function to retrieve config value from registry
     Sub LoadValue(ByVal KeyName As String, ByRef DefaultVal As Object)
         ' The control properties passed ByRef are written back when this returns. The current
-        ' control value acts as the default when the value is missing.
-        DefaultVal = Registry.GetValue("HKEY_CURRENT_USER\Software\Create\Create CoverSearch", KeyName, DefaultVal)
+        ' control value acts as the default when the value is missing, and also when the whole key
+        ' is, for which GetValue returns Nothing.
+        DefaultVal = If(Registry.GetValue("HKEY_CURRENT_USER\Software\Create\Create CoverSearch", KeyName, DefaultVal), DefaultVal)
     End Sub
 
     'Handles config save from form into registry

@@ -34,6 +34,6 @@ Public Class RuleTests
         Assert.Equal(0, Framed.GetPixel(64, 5).A)
         Assert.Equal(Color.Red.ToArgb(), Framed.GetPixel(64, 64).ToArgb())
         Dim Small As New Bitmap(100, 80)
-        Assert.Same(Small, Handler.ResizeAndReturn(Small, 500, 500, True))
+        Assert.Same(Small, Handler.ResizeAndReturn(Small, 500, 500, False))
     End Sub
 End Class

@@ -16,7 +16,9 @@ Public Class ScanTests
                   "The Testers/Folder/01.flac", "The Testers/Folder/folder.jpg",
                   "The Testers/Pattern/01.ogg", "The Testers/Pattern/cover.png",
                   "The Testers/Large/01.mp3", "The Testers/Large/Album_Large.jpg",
-                  "The Testers/NoMusic/notes.txt")
+                  "The Testers/NoMusic/notes.txt", "Locked/notes.txt")
+        ' A folder the user may not read is passed over (root reads it all the same).
+        Process.Start("chmod", "000 " & Path.Combine(Root, "Locked")).WaitForExit()
         Using H As New Host
             Dim WorkingDir As TextBox = H.Find(Of TextBox)("AAD_WorkingDir")
             Dim Scan As Button = H.Find(Of Button)("AAD_MissingCovers")

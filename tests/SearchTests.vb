@@ -1,7 +1,8 @@
 Public Class SearchTests
     Const SecretKey As String = "YOUR_AWS_SECRET_KEY"
     ReadOnly Library As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-    ReadOnly Album As String = Path.Combine(Library, "The Testers", "Great Album (2001) CD1")
+    ' The "&" in the artist is sent encoded to both services.
+    ReadOnly Album As String = Path.Combine(Library, "Testers & Co", "Great Album (2001) CD1")
     ReadOnly Colours As New Dictionary(Of String, Color) From {{"640x480", Color.Blue}, {"300x200", Color.Red}, {"200x100", Color.Lime}}
 
     ' Draws the stand-in's catalogue, one file not an image, and starts the stand-in with the given key as
@@ -11,10 +12,10 @@ Public Class SearchTests
         Directory.CreateDirectory(Covers)
         Directory.CreateDirectory(Album)
         File.WriteAllBytes(Path.Combine(Album, "01.mp3"), {})
-        Draw(Path.Combine(Covers, "The Testers - Great Album.png"), 300, 200, Color.Red)
-        Draw(Path.Combine(Covers, "The Testers - Great Album Deluxe.bmp"), 640, 480, Color.Blue)
+        Draw(Path.Combine(Covers, "Testers & Co - Great Album.png"), 300, 200, Color.Red)
+        Draw(Path.Combine(Covers, "Testers & Co - Great Album Deluxe.bmp"), 640, 480, Color.Blue)
         Draw(Path.Combine(Covers, "Other Band - Great Album.png"), 200, 100, Color.Lime)
-        File.WriteAllText(Path.Combine(Covers, "The Testers - Great Album Broken.gif"), "no image")
+        File.WriteAllText(Path.Combine(Covers, "Testers & Co - Great Album Broken.gif"), "no image")
         Dim Services As Net.Sockets.TcpListener = CoverServices.Start(0, Covers, Key)
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(Services.LocalEndpoint, Net.IPEndPoint).Port)
     End Sub
@@ -51,7 +52,7 @@ Public Class SearchTests
     <Fact>
     Public Sub SearchShowsTheAlbumsCoversFromBothServicesEachWithItsOwnThumbnail()
         Using H As Host = Search("/$artist/$album")
-            Assert.Equal({vbCr & "640x480", vbCr & "300x200", "The Testers - Great Album Deluxe" & vbCr & "640x480", "The Testers - Great Album" & vbCr & "300x200"}, Covers(H))
+            Assert.Equal({vbCr & "640x480", vbCr & "300x200", "Testers & Co - Great Album Deluxe" & vbCr & "640x480", "Testers & Co - Great Album" & vbCr & "300x200"}, Covers(H))
             Dim List As ListView = H.Find(Of ListView)("AAD_Preview")
             For Each Item As ListViewItem In List.Items
                 Dim Thumbnail As Bitmap = List.LargeImageList.Images(Item.ImageIndex)
@@ -76,7 +77,7 @@ Public Class SearchTests
     Public Sub AFailedServiceShowsItsMessageAndTheOtherServicesCoversStillShow()
         Using H As Host = Search("/$artist/$album", Key:="another key")
             Assert.StartsWith("An error occured while contacting Amazon Web Services", H.Messages(0))
-            Assert.Equal({"The Testers - Great Album Deluxe" & vbCr & "640x480", "The Testers - Great Album" & vbCr & "300x200"}, Covers(H))
+            Assert.Equal({"Testers & Co - Great Album Deluxe" & vbCr & "640x480", "Testers & Co - Great Album" & vbCr & "300x200"}, Covers(H))
         End Using
     End Sub
 
