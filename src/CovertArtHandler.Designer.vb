@@ -25,9 +25,9 @@ Partial Class CovertArtHandler
         Me.components = New System.ComponentModel.Container()
         Me.AAD_Panel = New System.Windows.Forms.Panel()
         Me.AAD_CoverSize = New System.Windows.Forms.NumericUpDown()
-        Me.AAD_Label4 = New System.Windows.Forms.Label()
+        Me.AAD_CoverSizeLabel = New System.Windows.Forms.Label()
         Me.AAD_SetDir = New System.Windows.Forms.Button()
-        Me.AAD_Label5 = New System.Windows.Forms.Label()
+        Me.AAD_WorkingDirLabel = New System.Windows.Forms.Label()
         Me.AAD_WorkingDir = New System.Windows.Forms.TextBox()
         Me.AAD_SplitContainer = New System.Windows.Forms.SplitContainer()
         Me.AAD_MissingCovers = New System.Windows.Forms.Button()
@@ -63,9 +63,9 @@ Partial Class CovertArtHandler
         'AAD_Panel
         '
         Me.AAD_Panel.Controls.Add(Me.AAD_CoverSize)
-        Me.AAD_Panel.Controls.Add(Me.AAD_Label4)
+        Me.AAD_Panel.Controls.Add(Me.AAD_CoverSizeLabel)
         Me.AAD_Panel.Controls.Add(Me.AAD_SetDir)
-        Me.AAD_Panel.Controls.Add(Me.AAD_Label5)
+        Me.AAD_Panel.Controls.Add(Me.AAD_WorkingDirLabel)
         Me.AAD_Panel.Controls.Add(Me.AAD_WorkingDir)
         Me.AAD_Panel.Controls.Add(Me.AAD_SplitContainer)
         Me.AAD_Panel.Dock = System.Windows.Forms.DockStyle.Fill
@@ -85,15 +85,15 @@ Partial Class CovertArtHandler
         Me.AAD_CoverSize.TabIndex = 7
         Me.AAD_CoverSize.Value = New Decimal(New Integer() {500, 0, 0, 0})
         '
-        'AAD_Label4
+        'AAD_CoverSizeLabel
         '
-        Me.AAD_Label4.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.AAD_Label4.AutoSize = True
-        Me.AAD_Label4.Location = New System.Drawing.Point(430, 7)
-        Me.AAD_Label4.Name = "AAD_Label4"
-        Me.AAD_Label4.Size = New System.Drawing.Size(77, 13)
-        Me.AAD_Label4.TabIndex = 6
-        Me.AAD_Label4.Text = "Cover size :"
+        Me.AAD_CoverSizeLabel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.AAD_CoverSizeLabel.AutoSize = True
+        Me.AAD_CoverSizeLabel.Location = New System.Drawing.Point(430, 7)
+        Me.AAD_CoverSizeLabel.Name = "AAD_CoverSizeLabel"
+        Me.AAD_CoverSizeLabel.Size = New System.Drawing.Size(77, 13)
+        Me.AAD_CoverSizeLabel.TabIndex = 6
+        Me.AAD_CoverSizeLabel.Text = "Cover size :"
         '
         'AAD_SetDir
         '
@@ -105,14 +105,14 @@ Partial Class CovertArtHandler
         Me.AAD_SetDir.Text = "..."
         Me.AAD_SetDir.UseVisualStyleBackColor = True
         '
-        'AAD_Label5
+        'AAD_WorkingDirLabel
         '
-        Me.AAD_Label5.AutoSize = True
-        Me.AAD_Label5.Location = New System.Drawing.Point(3, 6)
-        Me.AAD_Label5.Name = "AAD_Label5"
-        Me.AAD_Label5.Size = New System.Drawing.Size(114, 13)
-        Me.AAD_Label5.TabIndex = 1
-        Me.AAD_Label5.Text = "Working directory:"
+        Me.AAD_WorkingDirLabel.AutoSize = True
+        Me.AAD_WorkingDirLabel.Location = New System.Drawing.Point(3, 6)
+        Me.AAD_WorkingDirLabel.Name = "AAD_WorkingDirLabel"
+        Me.AAD_WorkingDirLabel.Size = New System.Drawing.Size(114, 13)
+        Me.AAD_WorkingDirLabel.TabIndex = 1
+        Me.AAD_WorkingDirLabel.Text = "Working directory:"
         '
         'AAD_WorkingDir
         '
@@ -388,9 +388,9 @@ Partial Class CovertArtHandler
     End Sub
     Friend WithEvents AAD_Panel As System.Windows.Forms.Panel
     Friend WithEvents AAD_CoverSize As System.Windows.Forms.NumericUpDown
-    Friend WithEvents AAD_Label4 As System.Windows.Forms.Label
+    Friend WithEvents AAD_CoverSizeLabel As System.Windows.Forms.Label
     Friend WithEvents AAD_SetDir As System.Windows.Forms.Button
-    Friend WithEvents AAD_Label5 As System.Windows.Forms.Label
+    Friend WithEvents AAD_WorkingDirLabel As System.Windows.Forms.Label
     Friend WithEvents AAD_SplitContainer As System.Windows.Forms.SplitContainer
     Friend WithEvents AAD_MissingCovers As System.Windows.Forms.Button
     Friend WithEvents AAD_Output As System.Windows.Forms.ListBox
