@@ -193,7 +193,7 @@ Public Class CovertArtHandler
                     MissingCoversDirPathes.Add(Path)
                     ' Because the path is not a root, it has at least two segments. Example:
                     ' "D:\Music\Artist\Album" is shown as "  >> ...\Artist\Album".
-                    AAD_Output.Items.Add("  >> ...\" & Tmp(Tmp.GetLength(0) - 2) & "\" & Tmp(Tmp.GetLength(0) - 1))
+                    AAD_Output.Items.Add(String_Initiator & "...\" & Tmp(Tmp.GetLength(0) - 2) & "\" & Tmp(Tmp.GetLength(0) - 1))
                 End If
             End If
         End If
@@ -399,7 +399,6 @@ Public Class CovertArtHandler
     'Parse URL list from amazon and yahoo answer
     Private Function ParseXMLAnswer(ByVal XMLDoc As XmlDocument, ByVal SP As SearchProvider) As List(Of CoverInfo)
         Dim ResultNodes As XmlNodeList
-        Dim XMLRoot As XmlElement
         Dim XMLManager As XmlNamespaceManager = New XmlNamespaceManager(XMLDoc.NameTable)
         Dim ImagesList As List(Of CoverInfo)
         Dim Size As String
@@ -407,7 +406,6 @@ Public Class CovertArtHandler
         Dim Url As String
 
         XMLManager.AddNamespace(SP.XMLNamespace.Prefix, SP.XMLNamespace.Uri)
-        XMLRoot = XMLDoc.DocumentElement
         ResultNodes = XMLDoc.SelectNodes(SP.XMLPath, XMLManager)
 
         ImagesList = New List(Of CoverInfo)
